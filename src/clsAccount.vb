@@ -1,5 +1,30 @@
 Imports Independentsoft.Pst
 ''' <summary>
+''' One account, filled from the inner XML of an Account element.
+''' </summary>
+Public Class clsAccount
+    Public AccountID As String = ""
+    Public Name As String = ""
+    Public WriteOnly Property XML() As String
+        Set(value As String)
+            Dim Reader As New clsXML
+            Reader.XML = value
+            Reader.Extract(AccountID, "AccountID")
+            Reader.Extract(Name, "Name")
+        End Set
+    End Property
+End Class
+''' <summary>
+''' Item type of COLTriggers.
+''' </summary>
+Public Class clsAccountTrigger
+End Class
+''' <summary>
+''' Item type of COLValidations.
+''' </summary>
+Public Class clsActionValidation
+End Class
+''' <summary>
 ''' Typed list of clsAccount over CollectionBase, filled from XML holding repeated Account elements.
 ''' </summary>
 Public Class COLAccounts

@@ -1,5 +1,31 @@
 Imports Independentsoft.Pst
 ''' <summary>
+''' One user, filled from the inner XML of a User element.
+''' </summary>
+Public Class clsUser
+    Public UserName As String = ""
+    Public WriteOnly Property XML() As String
+        Set(value As String)
+            Dim Reader As New clsXML
+            Reader.XML = value
+            Reader.Extract(UserName, "UserName")
+        End Set
+    End Property
+End Class
+''' <summary>
+''' One folder, filled from the inner XML of a Folder element.
+''' </summary>
+Public Class clsUserFolder
+    Public ID As String = ""
+    Public WriteOnly Property XML() As String
+        Set(value As String)
+            Dim Reader As New clsXML
+            Reader.XML = value
+            Reader.Extract(ID, "ID")
+        End Set
+    End Property
+End Class
+''' <summary>
 ''' Typed list of clsUser, filled from XML holding repeated User elements.
 ''' </summary>
 Public Class COLUsers

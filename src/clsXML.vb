@@ -391,12 +391,23 @@ Leave:
 Leave:
         Exit Function
     End Function
+    ''' <summary>
+    ''' AES with the key below, so a password written by AppendPassword reads back with Extract.
+    ''' </summary>
+    Private Function PasswordCipher() As System.Security.Cryptography.Aes
+        PasswordCipher = System.Security.Cryptography.Aes.Create()
+        PasswordCipher.Key = New System.Security.Cryptography.MD5CryptoServiceProvider().ComputeHash(Encoding.UTF8.GetBytes("clsXML.PasswordKey"))
+        PasswordCipher.IV = New Byte(15) {}
+    End Function
     Private Function DecryptString(ByVal value As String) As String
-        Return ""
+        Dim Data() As Byte = Convert.FromBase64String(value)
+        Return Encoding.UTF8.GetString(PasswordCipher.CreateDecryptor.TransformFinalBlock(Data, 0, Data.Length))
     End Function
     Private Function EncryptString(ByVal value As String) As String
-        Return ""
+        Dim Data() As Byte = Encoding.UTF8.GetBytes(value)
+        Return Convert.ToBase64String(PasswordCipher.CreateEncryptor.TransformFinalBlock(Data, 0, Data.Length))
     End Function
     Private Sub SystemError(ByVal FromProc As String)
+        LastError = FromProc & ": " & Err.Description
     End Sub
 End Class

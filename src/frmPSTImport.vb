@@ -455,19 +455,19 @@ Public Class frmPSTImport
                     ' body-less message is skipped.
                     My.Computer.FileSystem.DeleteFile(FolderMessages + Filename)
 
-                    ' The cancel check comes after the delete, so the file being uploaded is
-                    ' finished and removed before stopping.
-                    If Cancelled Then Exit For
-
                     If Me.ProgressBar.Value1 < Me.ProgressBar.Maximum Then
                         Me.ProgressBar.Value1 += 1
                     End If
+
+                    ' The cancel check comes after the delete, so the file being uploaded is
+                    ' finished and removed before stopping.
+                    If Cancelled Then Exit For
 
                 Next
 
             End If
 
-            Me.lblProgress.Text = "Complete. Exported " + Me.ProgressBar.Value1.ToString + " Messages"
+            Me.lblProgress.Text = "Complete. Exported " + (Me.ProgressBar.Value1 - 1).ToString + " Messages"
             Me.btnCancel.Visible = False
             Me.btnStart.Enabled = False
             ' Back is disabled once the export has run, so the finished settings cannot be changed
@@ -475,10 +475,10 @@ Public Class frmPSTImport
             Me.RadWizard.BackButton.Enabled = False
 
             If Me.optFilePickup.IsChecked = True Then
-                MsgBox("Saved " + Me.ProgressBar.Value1.ToString + " Messages To " + PickupFolder + ". You can now use the Email2DB File Pickup Account type to read and process these messages.", MsgBoxStyle.Information, "Email2DB")
+                MsgBox("Saved " + (Me.ProgressBar.Value1 - 1).ToString + " Messages To " + PickupFolder + ". You can now use the Email2DB File Pickup Account type to read and process these messages.", MsgBoxStyle.Information, "Email2DB")
 
             Else
-                MsgBox("Uploaded " + Me.ProgressBar.Value1.ToString + " Messages To Email2DB Web Services For Account " + Me.cmboAccounts.SelectedItem.Text, MsgBoxStyle.Information, "Email2DB")
+                MsgBox("Uploaded " + (Me.ProgressBar.Value1 - 1).ToString + " Messages To Email2DB Web Services For Account " + Me.cmboAccounts.SelectedItem.Text, MsgBoxStyle.Information, "Email2DB")
 
             End If
 

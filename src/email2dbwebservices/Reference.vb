@@ -9,6 +9,35 @@ Imports System.Xml.Serialization
 Namespace email2dbwebservices
     
     ''' <summary>
+    ''' Client of the Email2DB web service. The Url starts from the application setting and can
+    ''' be changed before a call.
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Web.Services.WebServiceBindingAttribute(Name:="Email2DBWSSoap", [Namespace]:="http://tempuri.org/")>  _
+    Partial Public Class Email2DBWS
+        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+        
+        Public Sub New()
+            MyBase.New
+            Me.Url = Global.Email2DBPSTExport.My.MySettings.Default.Email2DBPSTExport_email2dbwebservices_Email2DBWS
+        End Sub
+        
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/GetAccountsXML", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function GetAccountsXML(ByVal UserName As String, ByVal Password As String) As String
+            Dim results() As Object = Me.Invoke("GetAccountsXML", New Object() {UserName, Password})
+            Return CType(results(0),String)
+        End Function
+        
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/AddMessageAndHeaders", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function AddMessageAndHeaders(ByVal UserName As String, ByVal Password As String, ByVal AccountID As String, ByVal Filters As String, ByVal MessageData As String, ByVal MessageHeaders As String) As String
+            Dim results() As Object = Me.Invoke("AddMessageAndHeaders", New Object() {UserName, Password, AccountID, Filters, MessageData, MessageHeaders})
+            Return CType(results(0),String)
+        End Function
+    End Class
+    
+    ''' <summary>
     ''' Carries the outcome of the asynchronous Test call. The constructor is Friend, so only code
     ''' in this assembly can create one. Updating the web reference regenerates this file and
     ''' discards hand edits.
