@@ -81,4 +81,20 @@ Public Class WebServiceTests
         Assert.Equal("demo123", Form.txtWSPassword.Text)
         Form.Close()
     End Sub
+
+    <Fact>
+    Public Sub CancelledUploadReportsWhatTheServerStored()
+        Dim Form As frmPSTImport = ToAccountPage()
+        Form.txtWSUserName.Text = "demo"
+        Form.txtWSPassword.Text = "demo123"
+        Form.btnConnect.PerformClick()
+        Form.cmboAccounts.Items(1).Selected = True
+        ClickNext(Form)
+        CancelWhenShown(Form)
+        Form.btnStart.PerformClick()
+        Dim Stored As Integer = Directory.GetFiles(Path.Combine(Server.DataFolder, "A2")).Length
+        Assert.InRange(Stored, 1, 6)
+        Assert.Equal("Uploaded " & Stored & " Messages To Email2DB Web Services For Account Support", Messages.Last)
+        Form.Close()
+    End Sub
 End Class

@@ -138,6 +138,20 @@ Public Module Wizard
         ClickNext(Form)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the export's Cancel button as soon as it shows; its question is answered Yes.
+    ''' </summary>
+    Public Sub CancelWhenShown(Form As frmPSTImport)
+        Dim Canceller As New Timer With {.Interval = 1}
+        AddHandler Canceller.Tick, Sub()
+                                       If Form.btnCancel.Visible Then
+                                           Canceller.Stop()
+                                           Form.btnCancel.PerformClick()
+                                       End If
+                                   End Sub
+        Canceller.Start()
+    End Sub
+
     Public Function NewFolder(Name As String) As String
         Dim Folder As String = Path.Combine(Scratch, Name & "-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Folder)

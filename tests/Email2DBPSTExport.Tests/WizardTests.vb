@@ -150,17 +150,8 @@ Public Class WizardTests
     Public Sub CancelStopsTheExportAfterTheCurrentMessage()
         Dim Pickup As String = ""
         Dim Form As frmPSTImport = ToPickupExport("Personal", Pickup)
-        ' Clicks Cancel as soon as it shows; the question is answered Yes.
-        Dim Canceller As New Timer With {.Interval = 1}
-        AddHandler Canceller.Tick, Sub()
-                                       If Form.btnCancel.Visible Then
-                                           Canceller.Stop()
-                                           Form.btnCancel.PerformClick()
-                                       End If
-                                   End Sub
-        Canceller.Start()
+        CancelWhenShown(Form)
         Form.btnStart.PerformClick()
-        Canceller.Stop()
         Assert.Equal("Are you sure you want to cancel?", Messages(1))
         Dim Written As Integer = Directory.GetFiles(Pickup, "*.eml").Length
         Assert.InRange(Written, 1, 9)
