@@ -15,12 +15,17 @@ Public Class WebServiceTests
         Return Form
     End Function
 
-    <Fact>
-    Public Sub ConnectListsTheUsersNamedAccounts()
+    Private Function ConnectedAccountPage() As frmPSTImport
         Dim Form As frmPSTImport = ToAccountPage()
         Form.txtWSUserName.Text = "demo"
         Form.txtWSPassword.Text = "demo123"
         Form.btnConnect.PerformClick()
+        Return Form
+    End Function
+
+    <Fact>
+    Public Sub ConnectListsTheUsersNamedAccounts()
+        Dim Form As frmPSTImport = ConnectedAccountPage()
         Assert.Empty(Messages)
         Assert.Equal({"Sales", "Support"}, Enumerable.Range(0, Form.cmboAccounts.Items.Count).Select(Function(i) Form.cmboAccounts.Items(i).Text))
         Assert.Equal("A1", Form.cmboAccounts.SelectedItem.Tag)
@@ -60,10 +65,7 @@ Public Class WebServiceTests
         Dim WorkFolder As String = Path.Combine(Application.UserAppDataPath, "Email2DBPstImportWizard")
         Directory.CreateDirectory(WorkFolder)
         File.WriteAllText(Path.Combine(WorkFolder, "left-over.eml"), "Subject: old")
-        Form = ToAccountPage()
-        Form.txtWSUserName.Text = "demo"
-        Form.txtWSPassword.Text = "demo123"
-        Form.btnConnect.PerformClick()
+        Form = ConnectedAccountPage()
         ClickNext(Form)
         Form.btnStart.PerformClick()
         Assert.Equal("Uploaded 7 Messages To Email2DB Web Services For Account Sales", Messages.Single)
@@ -84,10 +86,7 @@ Public Class WebServiceTests
 
     <Fact>
     Public Sub CancelledUploadReportsWhatTheServerStored()
-        Dim Form As frmPSTImport = ToAccountPage()
-        Form.txtWSUserName.Text = "demo"
-        Form.txtWSPassword.Text = "demo123"
-        Form.btnConnect.PerformClick()
+        Dim Form As frmPSTImport = ConnectedAccountPage()
         Form.cmboAccounts.Items(1).Selected = True
         ClickNext(Form)
         CancelWhenShown(Form)
