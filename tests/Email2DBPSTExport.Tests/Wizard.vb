@@ -9,16 +9,15 @@ Public Module Wizard
     Public ReadOnly Scratch As String = Path.Combine(Path.GetTempPath(), "e2dbtests-" & Process.GetCurrentProcess.Id)
     Public ReadOnly TestData As String
     ''' <summary>
-    ''' The text of each message box shown, in order, and the answers waiting for the next boxes.
-    ''' A box with no waiting answer gets Yes, or OK when it has no Yes button.
+    ''' The text of each message box shown, in order. Each box is answered Yes, or OK when it has
+    ''' no Yes button.
     ''' </summary>
     Public Messages As New List(Of String)
-    Public Answers As New Queue(Of DialogResult)
     Private Answerer As Timer
 
     Sub New()
         Directory.CreateDirectory(Scratch)
-        ' Both are read by Mono at first use, so the tests' store and settings stay their own.
+        ' Mono reads these at first use, so the tests' store and settings stay their own.
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Scratch, "registry"))
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Scratch, "data"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Scratch, "config"))
@@ -56,7 +55,6 @@ Public Module Wizard
     Public Function OpenWizard(Optional WebServicesURL As String = "http://127.0.0.1:9/") As frmPSTImport
         UseInstall(WebServicesURL)
         Messages.Clear()
-        Answers.Clear()
         If Answerer Is Nothing Then
             Answerer = New Timer With {.Interval = 20}
             AddHandler Answerer.Tick, AddressOf AnswerMessageBox
@@ -72,9 +70,7 @@ Public Module Wizard
         For Each Box As Form In Application.OpenForms.Cast(Of Form).ToList
             If Box.GetType.Name = "MessageBoxForm" AndAlso Box.Visible Then
                 Messages.Add(Box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box))
-                If Answers.Count > 0 Then
-                    Box.DialogResult = Answers.Dequeue
-                ElseIf Box.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes") Then
+                If Box.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes") Then
                     Box.DialogResult = DialogResult.Yes
                 Else
                     Box.DialogResult = DialogResult.OK
