@@ -109,11 +109,11 @@ Public Module SharedGlobals
     Return sb.ToString().ToLower
   End Function
   Public Function InitSettings() As Boolean
+    Dim Key As Microsoft.Win32.RegistryKey = Nothing
     Try
       Dim Agent As String = ""
 
       Dim KeyBasePath As String = ""
-      Dim Key As Microsoft.Win32.RegistryKey
 
       ' The 32-bit registry view is tried second, for installs that only wrote under Wow6432Node.
       Key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\LorlaRo\\Email2DB\\3\\Settings")
@@ -168,9 +168,7 @@ Public Module SharedGlobals
         RegisteredUser = Key.GetValue("RegisteredUser", "")
         RegisteredSerial = Key.GetValue("SerialNumber", "")
         WebAccessDNS = Key.GetValue("WebAccessDNS", "127.0.0.1")
-        ' Ports above 32767 overflow CShort. The exception is caught below and InitSettings
-        ' returns False.
-        WebAccessPort = CShort(Key.GetValue("WebAccessPort", "8005"))
+        WebAccessPort = CInt(Key.GetValue("WebAccessPort", "8005"))
         Hosted = Key.GetValue("HostedEdition", False)
         RemoteAdmin = Key.GetValue("RemoteAdmin", False)
         MessageStoreAzure = Key.GetValue("MessageStoreAzure", False)
@@ -212,6 +210,8 @@ Public Module SharedGlobals
     Catch ex As Exception
       LastError = Err.Description
       Return False
+    Finally
+      If Not Key Is Nothing Then Key.Close()
     End Try
   End Function
   Private Sub SetTextLabels()

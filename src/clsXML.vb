@@ -42,11 +42,12 @@ Public Class clsXML
                 XMLString = ""
             End If
             ' Forces the lowercased copy to be rebuilt and restarts reading at the first
-            ' character.
+            ' character. The stop tag is looked up again in the new text.
             XMLLowered = False
             XMLLower = Nothing
             XMLLevel = 0
             XMLPointer = 1
+            XMLExtractUntilPOS = 0
         End Set
     End Property
     Public Function GetXML() As String
@@ -149,11 +150,12 @@ L0:
                 ' Undoes UEncode first, because Append hex-encodes last.
                 XPVar = UDecode(Data)
                 If InStr(1, XPVar, "&") > 0 Then
-                    XPVar = Replace(XPVar, "&amp;", "&")
                     XPVar = Replace(XPVar, "&apos;", "'")
                     XPVar = Replace(XPVar, "&quot;", Chr(34))
                     XPVar = Replace(XPVar, "&lt;", "<")
                     XPVar = Replace(XPVar, "&gt;", ">")
+                    ' Last, so that an escaped "&lt;" is not decoded twice into "<".
+                    XPVar = Replace(XPVar, "&amp;", "&")
                 End If
                 ' These markers carry no "&"; they are this class's own escapes for control
                 ' characters.
@@ -184,11 +186,11 @@ L0:
                 Exit Function
         End Select
         XPVar = Data
-        XPVar = Replace(XPVar, "&amp;", "&")
         XPVar = Replace(XPVar, "&apos;", "'")
         XPVar = Replace(XPVar, "&quot;", Chr(34))
         XPVar = Replace(XPVar, "&lt;", "<")
         XPVar = Replace(XPVar, "&gt;", ">")
+        XPVar = Replace(XPVar, "&amp;", "&")
         XPVar = Replace(XPVar, "#xD;", vbCr)
         XPVar = Replace(XPVar, "#xA;", vbLf)
         XPVar = Replace(XPVar, "#x9;", vbTab)
@@ -274,7 +276,7 @@ L0:
             Dim i As Long
             Dim Line As String
             For i = 0 To UBound(Arr)
-                Line = Trim(Arr(i))
+                Line = Arr(i).Trim(" "c, ControlChars.Tab)
                 If Len(Line) > 0 Then
                     XMLRM.Append(XMLIndent() & Line & XMLTerminator)
                 End If

@@ -297,6 +297,7 @@ Public Class frmPSTImport
 
                 If AccountID.Length = 0 Then
 
+                    Me.btnStart.Enabled = True
                     Exit Sub
                 End If
 
@@ -438,6 +439,7 @@ Public Class frmPSTImport
                     '*************** PARSE WHERE HEADERS END AND THE DATA STARTS
                     pos = InStr(EMLData, vbCrLf + vbCrLf)
                     ' With no blank line, EMLData keeps the whole file and is sent as the body.
+                    EMLHeaders = ""
                     If pos > 0 Then
                         '************** IF WE FIND HEADERS & DATA THEN SPLIT THEM
                         EMLHeaders = Mid(EMLData, 1, pos - 1)
@@ -483,6 +485,8 @@ Public Class frmPSTImport
             End If
 
         Catch ex As Exception
+            Me.btnCancel.Visible = False
+            Me.btnStart.Enabled = True
             MsgBox("System Error: " + Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "Email2DB")
         End Try
 
@@ -580,6 +584,10 @@ Public Class frmPSTImport
             RadWizard.NextButton.Enabled = True
 
         Catch ex As Exception
+            If Me.TreeFolders.Nodes.Count > 0 Then Me.TreeFolders.Enabled = True
+            Me.lblFolderRead.Visible = False
+            Me.Cursor = Cursors.Arrow
+            RadWizard.NextButton.Enabled = True
             MsgBox("Error Filling Folder Tree: " + Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, "Email2DB")
         End Try
 

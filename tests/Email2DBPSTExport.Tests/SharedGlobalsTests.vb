@@ -52,7 +52,7 @@ Public Class SharedGlobalsTests
         Assert.False(InitSettings())
         Assert.Equal("Connection string not in registry", LastError)
         UseInstall()
-        Registry.LocalMachine.CreateSubKey(SettingsKey).SetValue("WebAccessPort", "40000")
+        Registry.LocalMachine.CreateSubKey(SettingsKey).SetValue("WebAccessPort", "none")
         Try
             Assert.False(InitSettings())
             Assert.NotEmpty(LastError)

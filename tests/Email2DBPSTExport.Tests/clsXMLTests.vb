@@ -80,6 +80,11 @@ Public Class clsXMLTests
         Assert.Equal("1", Value)
         Assert.False(Reader.Extract(Value, "N"))
         Assert.Equal("", Value)
+        ' A new text is limited by its own stop tag, not by where the old text had it.
+        Reader.XML = "<N>3</N><Stop><N>4</N></Stop>"
+        Assert.True(Reader.Extract(Value, "N"))
+        Assert.Equal("3", Value)
+        Assert.False(Reader.Extract(Value, "N"))
     End Sub
 
     <Fact>
