@@ -52,25 +52,25 @@ Public Module SharedGlobals
   ''' </summary>
   Public Function UniqueKey() As String
     On Error Resume Next
-    Dim a, b, c, d, e, f As String
-    Dim g As Int32 = 0
+    Dim DayPart, TimerDigits, RandomPart, TimerPart As String
+    Dim Number As Int32 = 0
     Randomize()
-    g = Int(65535 * Rnd() + 1)
-    c = Right("0000" & Hex(g), 4)
+    Number = Int(65535 * Rnd() + 1)
+    RandomPart = Right("0000" & Hex(Number), 4)
     ' Example: Timer 45296.1234 gives "452961234", which yields "1234" and then "12340000". 1234
-    ' is not above 4095, so d is "4D2".
-    b = Val(Right(Replace(CStr(DateAndTime.Timer), ".", ""), 4)) & "0000"
-    g = Val(Mid(b, 1, 4))
+    ' is not above 4095, so TimerPart is "4D2".
+    TimerDigits = Val(Right(Replace(CStr(DateAndTime.Timer), ".", ""), 4)) & "0000"
+    Number = Val(Mid(TimerDigits, 1, 4))
     ' Four decimal digits can reach 9999, which needs 4 hex digits. Falling back to 3 digits (at
-    ' most 999) keeps d to 3 hex digits.
-    If g > 4095 Then
-      g = Val(Mid(b, 1, 3))
+    ' most 999) keeps TimerPart to 3 hex digits.
+    If Number > 4095 Then
+      Number = Val(Mid(TimerDigits, 1, 3))
     End If
-    d = Hex(g)
-    a = "000"
+    TimerPart = Hex(Number)
+    DayPart = "000"
     ' Day offset is 0 on January 1. February 1 is 31, which becomes "01F".
-    a = Right(a & Hex(DateDiff(DateInterval.Day, DateSerial(Year(Now), 1, 1), Now.Date)), 3)
-    UniqueKey = c & d & a
+    DayPart = Right(DayPart & Hex(DateDiff(DateInterval.Day, DateSerial(Year(Now), 1, 1), Now.Date)), 3)
+    UniqueKey = RandomPart & TimerPart & DayPart
   End Function
   ''' <summary>
   ''' Any Encoding other than "base64" (case-insensitive) returns the 16 hash bytes URL-encoded
@@ -78,13 +78,12 @@ Public Module SharedGlobals
   ''' </summary>
   Public Function MD5Hash(ByVal strData As String, Optional ByVal Encoding As String = "Base64") As String
     Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
-    Dim bytValue(), bytHash() As [Byte]
+    Dim bytValue(), bytHash() As Byte
     bytValue = System.Text.Encoding.UTF8.GetBytes(strData)
     bytHash = md5.ComputeHash(bytValue)
     md5 = Nothing 'release the handle
     If Encoding.ToLower = "base64" Then
-      Dim a As String = Convert.ToBase64String(bytHash)
-      Return a
+      Return Convert.ToBase64String(bytHash)
     End If
     Return System.Web.HttpUtility.UrlEncode(bytHash)
   End Function
@@ -111,8 +110,6 @@ Public Module SharedGlobals
   Public Function InitSettings() As Boolean
     Dim Key As Microsoft.Win32.RegistryKey = Nothing
     Try
-      Dim Agent As String = ""
-
       Dim KeyBasePath As String = ""
 
       ' The 32-bit registry view is tried second, for installs that only wrote under Wow6432Node.
@@ -273,11 +270,11 @@ Public Module SharedGlobals
     End Try
   End Function
   ''' <summary>
-  ''' Uses the first match, case-insensitive. Example: "pagetitle" gives g = 11, so text starts 11
-  ''' chars after "&lt;". Empty or whitespace content falls back to DefaultText.
+  ''' Uses the first match, case-insensitive. Example: "pagetitle" gives OpenTagLength = 11, so text
+  ''' starts 11 chars after "&lt;". Empty or whitespace content falls back to DefaultText.
   ''' </summary>
   Private Function LangTag(ByVal TagName As String, ByVal DefaultText As String) As String
-    Dim g As Int32 = 0
+    Dim OpenTagLength As Int32 = 0
     Dim StartAt As Int32 = 0
     Dim StopAt As Int32 = 0
     Try
@@ -285,9 +282,9 @@ Public Module SharedGlobals
       If StartAt > 0 Then
         StopAt = InStr(StartAt, LangXML, "</" & TagName & ">", vbTextCompare)
         If StopAt > StartAt Then
-          g = TagName.Length + 2
-          If StopAt - (StartAt + g) > 0 Then
-            LangTag = Mid(LangXML, StartAt + g, StopAt - (StartAt + g)).Trim
+          OpenTagLength = TagName.Length + 2
+          If StopAt - (StartAt + OpenTagLength) > 0 Then
+            LangTag = Mid(LangXML, StartAt + OpenTagLength, StopAt - (StartAt + OpenTagLength)).Trim
           Else
             LangTag = ""
           End If
