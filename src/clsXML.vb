@@ -76,7 +76,7 @@ Public Class clsXML
     ''' </summary>
     Public Function Extract(ByRef Var As Object, ByVal Element As String, Optional IsXML As Boolean = False, Optional IsPassword As Boolean = False) As Boolean
         On Error GoTo L0
-        Dim di As String
+        Dim Content As String
         Dim St As Integer
         Dim En As Integer
         '-- Lower XML
@@ -106,7 +106,7 @@ Public Class clsXML
             If En > 0 Then
                 ' For "<user>ab</user>": St=1, content starts at 1+4+2=7, En=9, length 2 gives
                 ' "ab", and the pointer becomes 9+4+3=16, just past the end.
-                di = Mid(XMLString, St + Len(Element) + 2, En - (St + Len(Element) + 2))
+                Content = Mid(XMLString, St + Len(Element) + 2, En - (St + Len(Element) + 2))
                 XMLPointer = En + Len(Element) + 3
                 Extract = True
             Else
@@ -119,20 +119,20 @@ Public Class clsXML
         End If
         If IsPassword Then
             ' The "enc:" prefix is the marker that AppendPassword writes.
-            If Mid(di, 1, 4) = "enc:" Then
-                Var = DecryptString(Mid(di, 5))
+            If Mid(Content, 1, 4) = "enc:" Then
+                Var = DecryptString(Mid(Content, 5))
                 Exit Function
             Else
-                Var = XPVar(Var, di)
+                Var = XPVar(Var, Content)
                 Exit Function
             End If
         Else
             If IsXML = False Then
-                Var = XPVar(Var, di)
+                Var = XPVar(Var, Content)
             Else
                 ' IsXML returns the raw inner text, so a nested section can be handed to another
                 ' reader.
-                Var = di
+                Var = Content
             End If
             Exit Function
         End If
