@@ -368,7 +368,7 @@ Public Class frmPSTImport
                         ' time.
                         Dim MsgFileName As String = Format(ReceivedDate, "yyyyMMddHHmmss") & "_" & ItemCollection(count).Id & ".eml"
 
-                        ItemCollection(count).GetMessageFile.ConvertToMimeMessage.Save((FolderMessages + MsgFileName), True)
+                        ItemCollection(count).GetMessageFile.ConvertToMimeMessage.Save(FolderMessages + MsgFileName, True)
 
                         ' SortedList orders its keys, so uploads go oldest first. A repeated file
                         ' name makes Add throw, which ends the whole run through the outer Catch.
@@ -420,7 +420,6 @@ Public Class frmPSTImport
                 Dim EMLData As String = ""
                 Dim EMLHeaders As String = ""
                 Dim pos As Integer = 0
-                Dim Filters As String = ""
                 Dim WSUser As String = Me.txtWSUserName.Text
                 Dim WSPassword As String = Me.txtWSPassword.Text
 
@@ -665,7 +664,7 @@ Public Class frmPSTImport
 
     End Sub
 
-    Private Sub btnCancel_Click_1(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
 
         If MsgBox("Are you sure you want to cancel?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Email2DB") = MsgBoxResult.Yes Then
             Cancelled = True
